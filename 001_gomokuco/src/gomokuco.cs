@@ -180,12 +180,17 @@ namespace gomokuco
             // Code page 866 is used for output. The box-drawing characters of the grid are written
             // in this encoding.
             Console.OutputEncoding = System.Text.Encoding.GetEncoding("cp866");
-            // Set window dimensions
-            Console.WindowWidth = XHLP + 45;
-            Console.WindowHeight = YPOZ + MAXNOM * SBY + 2;
-            // The buffer height is made equal to the window height so that the window does not
-            // scroll.
-            Console.BufferHeight = Console.WindowHeight;
+            // Set window dimensions. Under Mono these setters throw NotSupportedException, and the
+            // terminal keeps its own size.
+            try
+            {
+                Console.WindowWidth = XHLP + 45;
+                Console.WindowHeight = YPOZ + MAXNOM * SBY + 2;
+                // The buffer height is made equal to the window height so that the window does not
+                // scroll.
+                Console.BufferHeight = Console.WindowHeight;
+            }
+            catch (NotSupportedException) { }
             Console.Clear(); // Using the new size
 
             // Game field
@@ -626,8 +631,8 @@ namespace gomokuco
         {
             J = (short)Console.WindowWidth;
             // A width of 1 column hides the board while the dialog is open. The saved width J is
-            // restored afterwards.
-            Console.WindowWidth = 1;
+            // restored afterwards. Under Mono the width can't be set, and the board stays.
+            try { Console.WindowWidth = 1; } catch (NotSupportedException) { }
 
             // Do you want to continue the game
             I = (short)Interaction.MsgBox("Continue?", MsgBoxStyle.YesNo, "");
@@ -636,7 +641,7 @@ namespace gomokuco
                 ProjectData.EndApp();
             }
 
-            Console.WindowWidth = J;
+            try { Console.WindowWidth = J; } catch (NotSupportedException) { }
         }
 
         private static void POZA()
