@@ -228,8 +228,8 @@ Friend Class frmGOMOKU
 				' K steps back along direction T, so the five start points cover every line of
 				' five through (X,Y). The bounds below keep the far end inside 1..19; for example,
 				' T=3 needs X1 between 5 and 19.
-				X1 = X + Sgn(T - 2) * K
-				Y1 = Y - Sgn(T) * K
+				X1 = X + Math.Sign(T - 2) * K
+				Y1 = Y - Math.Sign(T) * K
 				Select Case T
 					Case 0
 						TTT = X1 > 0 And X1 < 16
@@ -257,8 +257,8 @@ Friend Class frmGOMOKU
 					LIO = LINP(T, X1, Y1, OPPON)
 					L = 0
 					Do
-						X11 = X1 - Sgn(T - 2) * L
-						Y11 = Y1 + Sgn(T) * L
+						X11 = X1 - Math.Sign(T - 2) * L
+						Y11 = Y1 + Math.Sign(T) * L
 						If LIO = 0 Then
 							' An open line raises each of its cells by the step in WEIGHT. For
 							' example, a second stone adds WEIGHT(3)-WEIGHT(2) = 20-4 = 16.
