@@ -43,7 +43,7 @@ namespace gomokuco.Tests
     /// <summary>The game's own module, reached by reflection in this process.</summary>
     static class Game
     {
-        static readonly Type Module = Type.GetType("gomokuco.gomokuco, gomokuco", true);
+        public static readonly Type Module = Type.GetType("gomokuco.gomokuco, gomokuco", true);
         const BindingFlags Private = BindingFlags.NonPublic | BindingFlags.Static;
 
         public static short Get(string field) => (short)Module.GetField(field, Private).GetValue(null);
@@ -139,7 +139,7 @@ namespace gomokuco.Tests
         static void Main(string[] args)
         {
             new Boxes(args.Skip(1).ToArray()).Seen = text => File.AppendAllText(args[0], text + "\n");
-            Type.GetType("gomokuco.gomokuco, gomokuco", true).Assembly.EntryPoint.Invoke(null, null);
+            Game.Module.Assembly.EntryPoint.Invoke(null, null);
         }
     }
 }
