@@ -1,8 +1,6 @@
 using global::Microsoft.VisualBasic;
 using global::Microsoft.VisualBasic.CompilerServices;
 using global::System;
-using Microsoft.VisualBasic;
-using System;
 
 namespace gomokuco
 {
@@ -267,7 +265,7 @@ namespace gomokuco
 
             FLAG = false;
 
-            Microsoft.VisualBasic.VBMath.Randomize();
+            VBMath.Randomize();
         }
 
         private static void ANAKEY()
@@ -686,7 +684,7 @@ namespace gomokuco
                         if (BOARD[I, J] == 0) // If the cell is empty
                         {
                             // Bid for the impact of the move
-                            roundNumber = VALUE[I, J, PLAYER] * (16 + ATFAC) / 16 + VALUE[I, J, OPPON] + Microsoft.VisualBasic.VBMath.Rnd() * 4;
+                            roundNumber = VALUE[I, J, PLAYER] * (16 + ATFAC) / 16 + VALUE[I, J, OPPON] + VBMath.Rnd() * 4;
                             VALU = (short)Math.Round(roundNumber);
 
                             if (VALU > MAX)
