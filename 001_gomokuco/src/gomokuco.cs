@@ -158,16 +158,14 @@ namespace gomokuco
             YHLP = 0;
 
             // Window size
-            I = (short)Console.LargestWindowHeight;
             // Needed size for 19 cells: height 0 + 19*2 + 2 = 40 rows, width XHLP + 45 = 80 + 45 =
             // 125 columns.
-            if (I < YPOZ + MAXNOM * SBY + 2)
+            if (Console.LargestWindowHeight < YPOZ + MAXNOM * SBY + 2)
             {
                 Interaction.MsgBox("The screen is too small");
                 ProjectData.EndApp();
             }
-            I = (short)Console.LargestWindowWidth;
-            if (I < XHLP + 45)
+            if (Console.LargestWindowWidth < XHLP + 45)
             {
                 Interaction.MsgBox("The screen is too small");
                 ProjectData.EndApp();
@@ -276,7 +274,7 @@ namespace gomokuco
                 case "NumPad8":
                     // Up increases Y because board rows are drawn from the bottom, as in DRAMOV
                     // and POZA.
-                    Y = (short)(checked(Y + 1));
+                    checked { ++Y; }
                     break;
 
                 case "DownArrow":
@@ -299,7 +297,7 @@ namespace gomokuco
                     checked
                     {
                         --X;
-                        Y = (short)(Y + 1);
+                        ++Y;
                     }
                     break;
 
@@ -317,7 +315,7 @@ namespace gomokuco
                     checked
                     {
                         ++X;
-                        Y = (short)(Y + 1);
+                        ++Y;
                     }
                     break;
 
@@ -408,16 +406,14 @@ namespace gomokuco
             {
                 PRGMAK();
             }
-            while (~GAMEEND != 0);
+            while (GAMEEND == 0);
         }
 
         private static void MESSAG()
         {
             // Do you want to continue the game
-            I = (short)Interaction.MsgBox(S + " New game?", MsgBoxStyle.YesNo);
-            // 7 is the No result of MsgBox, which leaves the program. Any other answer starts a
-            // new game.
-            if (I == 7)
+            // No leaves the program. Any other answer starts a new game.
+            if (Interaction.MsgBox(S + " New game?", MsgBoxStyle.YesNo) == MsgBoxResult.No)
             {
                 VYXOD();
             }
@@ -487,7 +483,7 @@ namespace gomokuco
                         LINP[T, X1, Y1, PLAYER] = NUM;
 
                         // The number of the line for the endgame
-                        if ((GAMEEND & checked((short)-(WINLINE == 0 ? 1 : 0))) != 0)
+                        if (GAMEEND != 0 && WINLINE == 0)
                         {
                             WINLINE = (short)(checked(T + 1));
                         }
@@ -583,8 +579,7 @@ namespace gomokuco
                 SIM[IGT] = SIM[PLAYER];
 
                 // Going back along the line
-                while (!(BOARD[checked((short)(X + DX)), checked((short)(Y + DY))] == 0) &
-                    BOARD[checked((short)(X + DX)), checked((short)(Y + DY))] == PLAYER)
+                while (!(BOARD[X + DX, Y + DY] == 0) & BOARD[X + DX, Y + DY] == PLAYER)
                 {
                     X = (short)(checked(X + DX));
                     Y = (short)(checked(Y + DY));
@@ -633,8 +628,7 @@ namespace gomokuco
             try { Console.WindowWidth = 1; } catch (NotSupportedException) { }
 
             // Do you want to continue the game
-            I = (short)Interaction.MsgBox("Continue?", MsgBoxStyle.YesNo, "");
-            if (I == 7)
+            if (Interaction.MsgBox("Continue?", MsgBoxStyle.YesNo, "") == MsgBoxResult.No)
             {
                 ProjectData.EndApp();
             }
@@ -652,8 +646,6 @@ namespace gomokuco
         ///</summary>
         private static void PRGMAK()
         {
-            var roundNumber = default(double);
-
             // No line is left open for a first stone, so the game ends in a tie.
             if (TOTLIN <= 0)
             {
@@ -684,8 +676,7 @@ namespace gomokuco
                         if (BOARD[I, J] == 0) // If the cell is empty
                         {
                             // Bid for the impact of the move
-                            roundNumber = VALUE[I, J, PLAYER] * (16 + ATFAC) / 16 + VALUE[I, J, OPPON] + VBMath.Rnd() * 4;
-                            VALU = (short)Math.Round(roundNumber);
+                            VALU = (short)Math.Round(VALUE[I, J, PLAYER] * (16 + ATFAC) / 16 + VALUE[I, J, OPPON] + VBMath.Rnd() * 4);
 
                             if (VALU > MAX)
                             {
@@ -720,11 +711,11 @@ namespace gomokuco
             for (I = 1; I <= MAXNOM; I++)
             {
                 Console.CursorLeft = XPOZ;
-                Console.CursorTop = checked(YPOZ + (short)(checked(I * SBY)) - 1);
+                Console.CursorTop = checked(YPOZ + I * SBY - 1);
                 Console.Write(LIN2);
 
                 Console.CursorLeft = XPOZ;
-                Console.CursorTop = checked(YPOZ + (short)(checked(I * SBY)));
+                Console.CursorTop = checked(YPOZ + I * SBY);
                 Console.WriteLine(LIN3);
             }
             Console.CursorLeft = XPOZ;
