@@ -31,14 +31,11 @@ namespace gomokuco
         private static short NUM;
         // Square width and height
         private static short SBX;
-        private static short COL;
         private static short SBY;
         // Line opponent number
         private static short LIO;
         // Temporary value
         private static short TTT;
-        private static short YW;
-        private static short YT;
         private static short DY;
         // Y-coordinate for the return path
         private static short Y11;
@@ -49,8 +46,6 @@ namespace gomokuco
         // X-Y-coordinate for the return path
         private static short X11;
         private static short DX;
-        private static short XT;
-        private static short XW;
 
         // Screen offset and help output position
         private static int XPOZ;
@@ -81,8 +76,6 @@ namespace gomokuco
         // Text and background color
         private static int PLAN;
         private static int FON;
-
-        private static int KEY;
 
         // Text strings
         private static string S;
