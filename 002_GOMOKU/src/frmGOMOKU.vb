@@ -37,15 +37,14 @@ Friend Class frmGOMOKU
 	End Sub
 
 	Private Sub frmGOMOKU_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
-		Dim KeyCode As Short = eventArgs.KeyCode
-		KOD = KeyCode
+		KOD = eventArgs.KeyCode
 		ANAKEY()
 	End Sub
 
 	Private Sub pbPOLE_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pbPOLE.MouseDown
 		KOD = 0
 		If e.Button = Windows.Forms.MouseButtons.Right Then
-			KOD = 66
+			KOD = Keys.B
 		End If
 		If e.Button = Windows.Forms.MouseButtons.Left Then
 			' Screen rows grow downward but Y grows upward. A click below the 19×16 px grid gives
@@ -55,7 +54,7 @@ Friend Class frmGOMOKU
 			If XW > 0 And XW < 20 And YW > 0 And YW < 20 Then
 				X = XW
 				Y = YW
-				KOD = 13
+				KOD = Keys.Enter
 			End If
 		End If
 		ANAKEY()
@@ -70,27 +69,27 @@ Friend Class frmGOMOKU
 
 	Private Sub ANAKEY()
 		Select Case KOD
-			Case 104, 38
+			Case Keys.NumPad8, Keys.Up
 				Y = Y + 1
-			Case 98, 40
+			Case Keys.NumPad2, Keys.Down
 				Y = Y - 1
-			Case 100, 37
+			Case Keys.NumPad4, Keys.Left
 				X = X - 1
-			Case 102, 39
+			Case Keys.NumPad6, Keys.Right
 				X = X + 1
-			Case 103, 36
+			Case Keys.NumPad7, Keys.Home
 				X = X - 1
 				Y = Y + 1
-			Case 99, 34
+			Case Keys.NumPad3, Keys.PageDown
 				X = X + 1
 				Y = Y - 1
-			Case 105, 33
+			Case Keys.NumPad9, Keys.PageUp
 				X = X + 1
 				Y = Y + 1
-			Case 97, 35
+			Case Keys.NumPad1, Keys.End
 				X = X - 1
 				Y = Y - 1
-			Case 13, 32
+			Case Keys.Enter, Keys.Space
 				If BOARD(X, Y) = 0 Then
 					MOVEXOD()
 					If Not GAMEEND = 0 Then
@@ -101,11 +100,11 @@ Friend Class frmGOMOKU
 						PRGMAK()
 					End If
 				End If
-			Case 65 'A
+			Case Keys.A
 				AUTOPLAY()
-			Case 66 'B
+			Case Keys.B
 				BOSS()
-			Case 81 'Q
+			Case Keys.Q
 				Me.Close()
 		End Select
 		If X < 1 Then
@@ -345,8 +344,8 @@ Friend Class frmGOMOKU
 	End Sub
 
 	Private Sub POZA()
-		Kurs.Left = CInt((X - 1) * SBX + 1)
-		Kurs.Top = CInt((19 - Y) * SBY + 1)
+		Kurs.Left = (X - 1) * SBX + 1
+		Kurs.Top = (19 - Y) * SBY + 1
 	End Sub
 
 	Private Sub PRGMAK()
