@@ -23,7 +23,7 @@ namespace gomokuco
         private static short PROGR;
         // End of play
         private static short GAMEEND;
-        // Current player
+        // Symbol and colour index that DRAMOV draws: the player, or 0 for a winning stone
         private static short IGT;
         // Line player number
         private static short LIP;
@@ -440,7 +440,7 @@ namespace gomokuco
 
                     switch (T)
                     {
-                        // Horisontal
+                        // Horizontal
                         case 0:
                             // TTT is -1 when a 5-cell line starting at X1,Y1 fits on the 19-cell
                             // board (start 1..15), otherwise 0. For T=3 the line runs toward
